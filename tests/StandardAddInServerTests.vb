@@ -3,8 +3,7 @@ Public Class StandardAddInServerTests
     Private ReadOnly m_folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
 
     Public Sub New()
-        Dim addIn As New AlsPDFSpeichern.AlsPDFSpeichern.StandardAddInServer
-        addIn.Activate(New Inventor.ApplicationAddInSite With {.Application = m_inventorApplication}, True)
+        Example.Program.LoadAddIn(m_inventorApplication)
     End Sub
 
     ' Saves a document made from a new file and returns how many message boxes it closed.
