@@ -86,11 +86,13 @@ Imports Inventor
                 bOldSilentOperation = m_inventorApplication.SilentOperation
                 m_inventorApplication.SilentOperation = True
 
-                ' Passing True saves a copy, so the open drawing keeps its own file name. The
-                ' ".pdf" extension selects the PDF output.
-                DocumentObject.SaveAs(sPDFFullname & ".pdf", True)
-
-                m_inventorApplication.SilentOperation = bOldSilentOperation
+                Try
+                    ' Passing True saves a copy, so the open drawing keeps its own file name. The
+                    ' ".pdf" extension selects the PDF output.
+                    DocumentObject.SaveAs(sPDFFullname & ".pdf", True)
+                Finally
+                    m_inventorApplication.SilentOperation = bOldSilentOperation
+                End Try
             End If
         End If
     End Sub

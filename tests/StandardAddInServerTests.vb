@@ -32,6 +32,14 @@ Public Class StandardAddInServerTests
     End Sub
 
     <Fact>
+    Public Sub ALockedPdfLeavesSilentOperationAsItWas()
+        Using IO.File.Create(IO.Path.Combine(m_folder, "A1.pdf"), 1, IO.FileOptions.None)
+            Assert.ThrowsAny(Of IO.IOException)(Function() Save("A1.idw"))
+        End Using
+        Assert.False(m_inventorApplication.SilentOperation)
+    End Sub
+
+    <Fact>
     Public Sub SavingAPartWritesNoPdf()
         Assert.Equal(3, Save("P1.ipt"))
         Assert.False(IO.File.Exists(IO.Path.Combine(m_folder, "P1.pdf")))
